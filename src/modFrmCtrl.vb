@@ -25,6 +25,7 @@ Module modFrmCtrl
 
     ' Tab-Settings defined in IniFile 
     Public strMeasureInterval As String = "1"                   ' Measurement Interval
+    Public intMeasureIntervall As Integer = 1                   ' Measurement Interval in Seconds, set at Test Start
     Public strMeasureingTime As String = "99999"                ' Stopp by Time 
     Public strResistDiffDeleay As String = "0"                  ' Interval for Determinong Resistance Diff in Minutes
     Public strNrMeasurementMeanValue As Object = "1"            ' Number of Measurements for Mean Value

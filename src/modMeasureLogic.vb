@@ -179,6 +179,7 @@ Module modMeasureLogic
 
         While boolStart = True
             heatingStateMeasure()
+            motorState()
             measureMode(intChannel)
             System.Windows.Forms.Application.DoEvents()
 

@@ -112,12 +112,13 @@ Public Class JobTests
     Sub StopButtonClosesRunningTest()
         Dim form = StartProgram()
         form.TxtCh2LimitValue.Text = "95"
-        ClickStopAfter(form, 1500, Sub() form.BtnCh1StartTest.PerformClick())
+        ClickStopAfter(form, 2000, Sub() form.BtnCh1StartTest.PerformClick())
         Assert.Equal("stopped", form.TxtCh1StateMeasure.Text)
         Assert.Equal("waiting ...", form.TxtCh1GelTime.Text)
         Assert.True(form.BtnCh1StartTest.Enabled And form.TxtCh2LimitValue.Enabled And form.TxtCh1Product.Enabled)
+        ' Interval 0: a row at every pass of the loop, not one a second.
         Dim log = IO.File.ReadAllLines(Assert.Single(IO.Directory.GetFiles(DataDir)))
-        Assert.True(log.Length > Array.IndexOf(log, "-----;-----") + 2)
+        Assert.InRange(log.Length - Array.IndexOf(log, "-----;-----") - 2, 3, 1000)
     End Sub
 
     ' Job 6

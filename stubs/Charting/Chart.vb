@@ -156,7 +156,11 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
             If item.Area Is Nothing Then item.Area = owner.ChartAreas(0)
             item.Curve.Color = colors(index Mod colors.Length)
             item.Curve.IsY2Axis = item.YAxisType = AxisType.Secondary
-            item.Area.Pane.CurveList.Add(item.Curve)
+            Dim pane As GraphPane = item.Area.Pane
+            pane.CurveList.Add(item.Curve)
+            ' As with the axes' Auto setting, a Y axis shows while a series is on it.
+            pane.YAxis.IsVisible = pane.CurveList.Any(Function(c) Not c.IsY2Axis)
+            pane.Y2Axis.IsVisible = pane.CurveList.Any(Function(c) c.IsY2Axis)
             item.Area.Redraw()
         End Sub
     End Class

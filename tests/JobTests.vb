@@ -148,10 +148,7 @@ Public Class JobTests
     ' Job 8
     <Fact>
     Sub ShowCheckedLogOrRefuseMoreThanOne()
-        WriteLog("A_Measure.csv", "Resin A", "")
-        WriteLog("B_Measure.csv", "Resin B", "")
-        Dim form = StartProgram()
-        form.TabControl.SelectedTab = form.TabPage3
+        Dim form = StartOnLogTab()
         form.DataGridView1.Rows(1).Cells(0).Value = True
         Assert.Equal({"Resin A - C1 - T1"}, Answer(DialogResult.OK, Sub() form.BtnLogSelected.PerformClick()))
         form.DataGridView1.Rows(0).Cells(0).Value = True
@@ -161,10 +158,7 @@ Public Class JobTests
     ' Job 9
     <Fact>
     Sub DeselectAllUnchecksEveryRow()
-        WriteLog("A_Measure.csv", "Resin A", "")
-        WriteLog("B_Measure.csv", "Resin B", "")
-        Dim form = StartProgram()
-        form.TabControl.SelectedTab = form.TabPage3
+        Dim form = StartOnLogTab()
         form.DataGridView1.Rows(0).Cells(0).Value = True
         form.DataGridView1.Rows(1).Cells(0).Value = True
         form.BtnLogDeSelect.PerformClick()
@@ -174,10 +168,8 @@ Public Class JobTests
     ' Job 10
     <Fact>
     Sub DeleteRemovesCheckedLogsOnlyAfterConfirmation()
-        Dim pathA = WriteLog("A_Measure.csv", "Resin A", "")
-        WriteLog("B_Measure.csv", "Resin B", "")
-        Dim form = StartProgram()
-        form.TabControl.SelectedTab = form.TabPage3
+        Dim form = StartOnLogTab()
+        Dim pathA = form.DataGridView1.Rows(1).Cells(15).Value
         form.DataGridView1.Rows(1).Cells(0).Value = True
         Answer(DialogResult.Cancel, Sub() form.BtnLogDelete.PerformClick())
         Assert.True(IO.File.Exists(pathA))
@@ -190,10 +182,7 @@ Public Class JobTests
     ' Job 11
     <Fact>
     Sub PlotDrawsOneCheckedLogAndRefusesTwo()
-        WriteLog("A_Measure.csv", "Resin A", "00:00:00;21.5;0;23;0.5" & vbCrLf & "01:02:03;121.4;0;23;-3.2")
-        WriteLog("B_Measure.csv", "Resin B", "")
-        Dim form = StartProgram()
-        form.TabControl.SelectedTab = form.TabPage3
+        Dim form = StartOnLogTab("00:00:00;21.5;0;23;0.5" & vbCrLf & "01:02:03;121.4;0;23;-3.2")
         form.DataGridView1.Rows(1).Cells(0).Value = True
         form.BtnLogToGraph.PerformClick()
         Assert.Same(form.TabPage5, form.TabControl.SelectedTab)

@@ -51,6 +51,17 @@ Friend Module TestProgram
     End Function
 
     ''' <summary>
+    ''' Starts the program on the log tab with logs A and B in the list, B first.
+    ''' </summary>
+    Function StartOnLogTab(Optional ByVal rowsA As String = "") As frmMaster
+        WriteLog("A_Measure.csv", "Resin A", rowsA)
+        WriteLog("B_Measure.csv", "Resin B", "")
+        Dim form = StartProgram()
+        form.TabControl.SelectedTab = form.TabPage3
+        Return form
+    End Function
+
+    ''' <summary>
     ''' Runs the action and answers each message box it shows with the result; gives their texts.
     ''' </summary>
     Function Answer(ByVal result As DialogResult, ByVal action As Action) As List(Of String)

@@ -98,13 +98,13 @@ Partial Class frmMaster
         Me.TxtCh1TestNr = New System.Windows.Forms.TextBox()
         Me.TxtCh1MixRatio = New System.Windows.Forms.TextBox()
         Me.TxtCh1TestQuant = New System.Windows.Forms.TextBox()
-        Me.RBtnCh1Method1 = New System.Windows.Forms.RadioButton() With {.Text = "Method 1", .Checked = True, .Location = New System.Drawing.Point(10, 152), .AutoSize = True}
-        Me.RBtnCh1Method2 = New System.Windows.Forms.RadioButton() With {.Text = "Method 2", .Location = New System.Drawing.Point(100, 152), .AutoSize = True}
-        Me.RBtnCh1Method3 = New System.Windows.Forms.RadioButton() With {.Text = "Method 3", .Location = New System.Drawing.Point(190, 152), .AutoSize = True}
+        Me.RBtnCh1Method1 = New System.Windows.Forms.RadioButton() With {.Text = "Method 1", .Checked = True, .Location = New System.Drawing.Point(10, 152), .Size = New System.Drawing.Size(85, 20)}
+        Me.RBtnCh1Method2 = New System.Windows.Forms.RadioButton() With {.Text = "Method 2", .Location = New System.Drawing.Point(100, 152), .Size = New System.Drawing.Size(85, 20)}
+        Me.RBtnCh1Method3 = New System.Windows.Forms.RadioButton() With {.Text = "Method 3", .Location = New System.Drawing.Point(190, 152), .Size = New System.Drawing.Size(85, 20)}
         Me.CheckCh1Temp = New System.Windows.Forms.CheckBox() With {.Text = "Product temperature", .Location = New System.Drawing.Point(10, 178), .AutoSize = True}
         Me.CheckCh1Heat = New System.Windows.Forms.CheckBox() With {.Text = "Heating", .Location = New System.Drawing.Point(180, 178), .AutoSize = True}
-        Me.TxtCh1SetHeatSV1 = New System.Windows.Forms.TextBox()
-        Me.BtnCh1SetHeatSV1 = New System.Windows.Forms.Button() With {.Text = "Set", .Location = New System.Drawing.Point(200, 203), .Size = New System.Drawing.Size(60, 23)}
+        Me.TxtCh1SetHeatSV1 = New System.Windows.Forms.TextBox() With {.Location = New System.Drawing.Point(10, 204), .Width = 60}
+        Me.BtnCh1SetHeatSV1 = New System.Windows.Forms.Button() With {.Text = "Set heating temp.", .Location = New System.Drawing.Point(80, 203), .Size = New System.Drawing.Size(130, 23)}
         Me.LblCh1GetHeatSV1 = New System.Windows.Forms.Label() With {.Text = "Heating set value"}
         Me.TxtCh1GetHeatSV1 = New System.Windows.Forms.TextBox()
         Me.LblCh1StateHeat = New System.Windows.Forms.Label() With {.Text = "Heating state"}
@@ -158,7 +158,6 @@ Partial Class frmMaster
         Place(GrpCh1, "Test-Nr.", TxtCh1TestNr, 10, 74)
         Place(GrpCh1, "Mix-Ratio", TxtCh1MixRatio, 10, 100)
         Place(GrpCh1, "Test-Quant.", TxtCh1TestQuant, 10, 126)
-        Place(GrpCh1, "Heating temp.", TxtCh1SetHeatSV1, 10, 204, 60)
         Place(GrpCh1, LblCh1GetHeatSV1, TxtCh1GetHeatSV1, 10, 230)
         Place(GrpCh1, LblCh1StateHeat, TxtCh1StateHeat, 10, 256)
         Place(GrpCh1, LblCh1Alarm, TxtCh1Alarm, 10, 282)
@@ -180,7 +179,7 @@ Partial Class frmMaster
                 TxtCh1TestTime, TxtCh1GelTime, TxtCh1ProdTemp, TxtCh1ProdForce, TxtCh1StartTemp, TxtCh1StartForce, TxtCh1Tmax, TxtCh1tTmax, TxtCh1LogFile}
             txt.ReadOnly = True
         Next
-        Me.GrpCh1.Controls.AddRange({RBtnCh1Method1, RBtnCh1Method2, RBtnCh1Method3, CheckCh1Temp, CheckCh1Heat, BtnCh1SetHeatSV1, BtnCh1StartTest, BtnCh1StopTest})
+        Me.GrpCh1.Controls.AddRange({RBtnCh1Method1, RBtnCh1Method2, RBtnCh1Method3, CheckCh1Temp, CheckCh1Heat, TxtCh1SetHeatSV1, BtnCh1SetHeatSV1, BtnCh1StartTest, BtnCh1StopTest})
         Place(GrpCh2, "Force limit", TxtCh2LimitValue, 10, 22, 60)
         Me.GrpCh2.Controls.Add(CheckCh2Heat)
         Me.TabPage1.Controls.AddRange({GrpCh1, GrpCh2, ChartCh1})

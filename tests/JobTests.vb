@@ -50,6 +50,9 @@ Public Class JobTests
         Assert.True(form.TxtCh1StateHeat.Visible)
         form.CheckCh1Heat.Checked = False
         Assert.False(form.BtnCh1SetHeatSV1.Visible)
+        ' No caption is left beside the hidden heating field
+        Dim heatRow = Rectangle.FromLTRB(0, form.TxtCh1SetHeatSV1.Top, form.BtnCh1SetHeatSV1.Right, form.TxtCh1SetHeatSV1.Bottom)
+        Assert.DoesNotContain(form.GrpCh1.Controls.OfType(Of Label)(), Function(l) l.Visible AndAlso l.Bounds.IntersectsWith(heatRow))
         form.CheckCh1Temp.Checked = True
         Assert.True(form.TxtCh1tTmax.Visible)
     End Sub

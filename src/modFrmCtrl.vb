@@ -629,10 +629,10 @@ Module modFrmCtrl
             ElseIf dblIntervalPos = 1 Then
                 chartChNrX.ChartAreas(2).AxisY2.Interval = 0.1
                 chartChNrX.ChartAreas(1).AxisY.Interval = 0.1
-            ElseIf dblIntervalPos > 0.5 Then
+            ElseIf dblIntervalPos = 0.5 Then
                 chartChNrX.ChartAreas(2).AxisY2.Interval = 0.05
                 chartChNrX.ChartAreas(1).AxisY.Interval = 0.05
-            ElseIf dblIntervalPos > 0.2 Then
+            ElseIf dblIntervalPos = 0.2 Then
                 chartChNrX.ChartAreas(2).AxisY2.Interval = 0.02
                 chartChNrX.ChartAreas(1).AxisY.Interval = 0.02
             Else
@@ -645,8 +645,9 @@ Module modFrmCtrl
     End Sub
 
     ''' <summary>
-    ''' Draws the gel point as a vertical line in series 2 at the measuring time, from 0 up to the
-    ''' reading plus 1. An invalid reading is set to 99, so the line tops out at 100.
+    ''' Draws the gel point as a vertical line in series 3, the gel series that initChart starts
+    ''' with (0,0), at the measuring time, from 0 up to the reading plus 1, labelled at its top.
+    ''' An invalid reading is set to 99, so the line tops out at 100.
     ''' </summary>
     Sub setGelPtLine(ByRef chartChNrX As Chart, ByVal intChannel As Integer, ByVal dblResistanceChNrX As Double, ByVal strProbeTemp As String)
         If dblResistanceChNrX > dblResistanceInvalid Then
@@ -654,17 +655,17 @@ Module modFrmCtrl
         End If
 
         If intChannel = 1 Then
-            chartChNrX.Series(2).Points.AddXY(diffSecondsCh1 / 60, 0)
-            chartChNrX.Series(2).Points.AddXY(diffSecondsCh1 / 60, dblResistanceChNrX + 1)
+            chartChNrX.Series(3).Points.AddXY(diffSecondsCh1 / 60, 0)
+            chartChNrX.Series(3).Points.AddXY(diffSecondsCh1 / 60, dblResistanceChNrX + 1)
             ' Add Label to to Point 2 
-            chartChNrX.Series(2).Points(1).Label = measureTimeCh1 & " / " & dblResistanceChNrX & "% / " & strProbeTemp & "°C"
+            chartChNrX.Series(3).Points(2).Label = measureTimeCh1 & " / " & dblResistanceChNrX & "% / " & strProbeTemp & "°C"
         End If
 
         If intChannel = 2 Then
-            chartChNrX.Series(2).Points.AddXY(diffSecondsCh2 / 60, 0)
-            chartChNrX.Series(2).Points.AddXY(diffSecondsCh2 / 60, dblResistanceChNrX + 1)
+            chartChNrX.Series(3).Points.AddXY(diffSecondsCh2 / 60, 0)
+            chartChNrX.Series(3).Points.AddXY(diffSecondsCh2 / 60, dblResistanceChNrX + 1)
             ' Add Label to to Point 2 
-            chartChNrX.Series(2).Points(1).Label = measureTimeCh2 & " / " & dblResistanceChNrX & "% / " & strProbeTemp & "°C"
+            chartChNrX.Series(3).Points(2).Label = measureTimeCh2 & " / " & dblResistanceChNrX & "% / " & strProbeTemp & "°C"
         End If
 
     End Sub
@@ -870,6 +871,9 @@ Module modFrmCtrl
         rowCount = frmMaster.DataGridView1.Rows.Count
         dblAxisYResistDiffPos = 0.1
         dblAxisYResistDiffNeg = -0.1
+        intAxisXMax = intAxisXMaxStart
+        intAxisYMax = intAxisYMaxStart
+        intAxisY2Max = 0
 
         For i = 0 To rowCount - 1
             If frmMaster.DataGridView1.Rows(i).Cells(0).Value = True Then

@@ -144,7 +144,8 @@ Module modMeasureLogic
 #End Region
     Public Sub measureStartTaster()
         'start measure
-        dblGelForceCh1 = Convert.ToDouble(frmMaster.TxtCh2LimitValue.Text)
+        ' An empty or non-numeric limit gives 0, which the range check below refuses.
+        Double.TryParse(frmMaster.TxtCh2LimitValue.Text, dblGelForceCh1)
 
         If dblGelForceCh1 >= 0.5 And dblGelForceCh1 <= 95 Then
             frmMaster.RBtnCh1Method1.Enabled = False
@@ -813,9 +814,8 @@ Module modMeasureLogic
                 ' below.
                 writeTextToFile(strLogPath1 + "_Measure_Temp.csv", "Measurement-Time;Probe-Temp.;Res.;Heat-Temp;Force")
 
-                ' The gel flag is cleared only here, at test start. The force of this first pass
-                ' was read before this reset. A flag left set by the previous test therefore makes
-                ' this pass report 0, and that 0 is also shown as the start force.
+                ' The gel flag is cleared here and when a test ends, so the force of this first
+                ' pass was read from the load cell.
                 boolGelLimitValue = False
 
             End If
@@ -958,6 +958,7 @@ Module modMeasureLogic
             bolAbbrechenCh1 = False
             bolIsStartedCh1 = False
             boolStart = False
+            boolGelLimitValue = False
 
             If strMeasureStateCh1 = "OFF" Then
                 intMeasureStateCh1 = 0

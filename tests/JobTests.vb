@@ -86,6 +86,9 @@ Public Class JobTests
         Assert.Equal("Measurement-Time;Probe-Temp.;Res.;Heat-Temp;Force", log(separator + 1))
         Assert.Matches("^00:00:0\d; 21.5;0;23;[0-9.]+$", log(separator + 2))
         Assert.Equal(1, form.DataGridView1.Rows.Count)
+        ' The next test reads the force of its first pass, though the last one ended at its gel point.
+        form.BtnCh1StartTest.PerformClick()
+        Assert.NotEqual("0", form.TxtCh1StartForce.Text)
 
         ' The settings saved at the start are read at the next start.
         Assert.Equal("Epoxy", ShowProgram().TxtCh1Product.Text)
@@ -94,8 +97,10 @@ Public Class JobTests
     <Fact>
     Sub TestStartRefusesLimitOutsideRange()
         Dim form = StartProgram()
-        form.TxtCh2LimitValue.Text = "95.5"
-        Assert.Equal({"please enter a Limit Value on a scale of 0.5 to 95.0"}, Answer(DialogResult.OK, Sub() form.BtnCh1StartTest.PerformClick()))
+        For Each limit In {"95.5", ""}
+            form.TxtCh2LimitValue.Text = limit
+            Assert.Equal({"please enter a Limit Value on a scale of 0.5 to 95.0"}, Answer(DialogResult.OK, Sub() form.BtnCh1StartTest.PerformClick()))
+        Next
         Assert.True(form.BtnCh1StartTest.Enabled)
         Assert.Empty(IO.Directory.GetFiles(DataDir))
     End Sub
@@ -193,6 +198,10 @@ Public Class JobTests
         Assert.Equal("Resin A / C1 / T1", chart.Series(0).LegendText)
         Assert.Equal({65.0, 127.0, 5.0, 0.5}, {chart.ChartAreas(0).AxisX.Maximum, chart.ChartAreas(0).AxisY.Maximum, chart.ChartAreas(1).AxisY.Maximum, chart.ChartAreas(1).AxisY.Interval})
         Assert.Equal(-3.2, chart.MasterPane.PaneList(1).CurveList(0).Points(1).Y)
+        ' Plotted again, the log gets the same axes.
+        form.TabControl.SelectedTab = form.TabPage3
+        form.BtnLogToGraph.PerformClick()
+        Assert.Equal({65.0, 127.0}, {chart.ChartAreas(0).AxisX.Maximum, chart.ChartAreas(0).AxisY.Maximum})
 
         form.TabControl.SelectedTab = form.TabPage3
         form.DataGridView1.Rows(0).Cells(0).Value = True

@@ -729,7 +729,7 @@ Module modFrmCtrl
                         curRow(0) = False
                         ' Column 0 starts unchecked. Column 15 holds the full path, which
                         ' logFilesDelete and logFilesToGraph read back.
-                        curRow(15) = chkFile.ToString
+                        curRow(15) = chkFile
                         ' I = Position of First ";", Variables containig Substring required
                         While LogFileRead.Peek >= 0 And intRowCount < 15
 
@@ -754,7 +754,7 @@ Module modFrmCtrl
                             ' first ";" is kept. For example, "Probe;Resin A" has length 13 and
                             ' the ";" at position 6, so the last 7 characters, "Resin A", remain.
                             ' A line without ";" has InStr 0 and is kept whole.
-                            curRow(intRowCount) = CStr(Right(strFileLine, iCropCharacterSize))
+                            curRow(intRowCount) = Right(strFileLine, iCropCharacterSize)
                             intRowCount += 1
                         End While
 
@@ -763,7 +763,7 @@ Module modFrmCtrl
                 Catch ex As Exception
                     ' A file that cannot be opened, for example one still open in another program,
                     ' is reported and left out of the grid.
-                    MsgBox(chkFile.ToString & ": konnte nicht geöffnet werden, bitte alle Log-Files schliessen")
+                    MsgBox(chkFile & ": konnte nicht geöffnet werden, bitte alle Log-Files schliessen")
 
                 End Try
             Next
@@ -805,12 +805,10 @@ Module modFrmCtrl
     ''' Unchecks the choice column in every row.
     ''' </summary>
     Sub logFilesDeSelect()
-        Dim i, j, rowCount As Integer
-        rowCount = frmMaster.DataGridView1.Rows.Count
-        i = 0
+        Dim j As Integer
 
         For j = 0 To frmMaster.DataGridView1.RowCount - 1
-            frmMaster.DataGridView1.Rows(j).Cells(i).Value = False
+            frmMaster.DataGridView1.Rows(j).Cells(0).Value = False
         Next
     End Sub
     ''' <summary>
@@ -820,7 +818,6 @@ Module modFrmCtrl
     Sub logFilesDelete()
 
         Dim chkCount, rowCount, i As Integer
-        Dim strLogFile As String
         Dim maxSelect As Integer = 20
 
         ' Get count selected Log Files
@@ -842,7 +839,6 @@ Module modFrmCtrl
 
                     If frmMaster.DataGridView1.Rows(i).Cells(0).Value = True Then
 
-                        strLogFile = frmMaster.DataGridView1.Rows(i).Cells(15).Value
                         System.IO.File.Delete(frmMaster.DataGridView1.Rows(i).Cells(15).Value)
 
                     End If

@@ -238,7 +238,7 @@ Module modMeasureLogic
     ''' needs 4, so that block does not follow in the same call.
     ''' </summary>
     Public Sub measureMode_orig(ByRef intChannel As Integer)
-        Dim dblSensCorrReturn2, dblSensCorrReturn As Double
+        Dim dblSensCorrReturn As Double
         If bolCh1 = True And intChannel = 1 Then
             If bolIsStartedCh1 = False Then
                 dblSensCorrReturn = CType(clsAppIni.WertLesen("Tab-Calibrate", "Sensor-Correction-Resistance", "", 1024), Double)
@@ -254,7 +254,7 @@ Module modMeasureLogic
 
                 'Show acual Set-Value Heat_1
                 For intCount = 1 To 3 Step 1
-                    Dim SVreturn As Integer = CType(getSV(1), Integer)
+                    Dim SVreturn As Integer = getSV(1)
                     If SVreturn <> 65535 Then
                         frmMaster.TxtCh1GetHeatSV1.Text = CStr(SVreturn / 10)
                         Exit For
@@ -579,7 +579,7 @@ Module modMeasureLogic
     ''' state 1 in the same call.
     ''' </summary>
     Public Sub measureMode(ByRef intChannel As Integer)
-        Dim dblSensCorrReturn2, dblSensCorrReturn As Double
+        Dim dblSensCorrReturn As Double
         If intChannel = 1 Then
             ' When bolCh1 is False, the device is not queried here: corrections, set value and
             ' temperature become 0 and the alarm becomes "OFF". The getSensCorr1(2) and
@@ -885,7 +885,7 @@ Module modMeasureLogic
                 If dblProdTempCh1 < 401 And heatingIstCh1 < 401 Then
                     writeTextToFile(strLogPath1 + "_Measure_Temp.csv", measureTimeCh1 + ";" +
                     Str(dblProdTempCh1) + ";" +
-                    CStr(0) + ";" +
+                    "0" + ";" +
                     CStr(heatingIstCh1) + ";" +
                     CStr(dblResistance)
                     )

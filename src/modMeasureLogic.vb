@@ -220,10 +220,10 @@ Module modMeasureLogic
                 While istIntervallSec <= intMotorOnOffPeriodSec
                     System.Threading.Thread.Sleep(500)
                     Stopp = Now
-                    istIntervallSec = (Stopp.Ticks - Start.Ticks) / 10000000
+                    istIntervallSec = (Stopp.Ticks - Start.Ticks) / TimeSpan.TicksPerSecond
                     System.Windows.Forms.Application.DoEvents()
                     diffDateCh1 = Now - startDateCh1
-                    diffSecondsCh1 = diffDateCh1.Ticks / 10000000
+                    diffSecondsCh1 = diffDateCh1.Ticks / TimeSpan.TicksPerSecond
                     measureTimeCh1 = Right("0" + CStr(diffSecondsCh1 \ 3600), 2) + ":" + Right("0" + CStr(diffSecondsCh1 \ 60 Mod 60), 2) + ":" + Right("0" + CStr(diffSecondsCh1 Mod 60), 2)
                     frmMaster.TxtCh1TestTime.Text = measureTimeCh1
                 End While
@@ -427,7 +427,7 @@ Module modMeasureLogic
             If intMeasureStateCh1 = 1 Then
                 'In progress -> measuring
                 diffDateCh1 = Now - startDateCh1
-                diffSecondsCh1 = diffDateCh1.Ticks / 10000000
+                diffSecondsCh1 = diffDateCh1.Ticks / TimeSpan.TicksPerSecond
                 measureTimeCh1 = Right("0" + CStr(diffSecondsCh1 \ 3600), 2) + ":" + Right("0" + CStr(diffSecondsCh1 \ 60 Mod 60), 2) + ":" + Right("0" + CStr(diffSecondsCh1 Mod 60), 2)
                 lngmeasureSecCh1 = diffSecondsCh1
                 If diffSecondsCh1 \ 60 >= CInt(strMeasureingTime) Then
@@ -822,9 +822,9 @@ Module modMeasureLogic
             If intMeasureStateCh1 = 1 Then
                 'In progress -> measuring
                 diffDateCh1 = Now - startDateCh1
-                diffSecondsCh1 = diffDateCh1.Ticks / 10000000
-                ' There are 10,000,000 ticks per second, and the quotient is rounded when stored
-                ' in the Long. The string is hh:mm:ss, so 3725 s gives "01:02:05".
+                diffSecondsCh1 = diffDateCh1.Ticks / TimeSpan.TicksPerSecond
+                ' The seconds are rounded when stored in the Long. The string is hh:mm:ss, so 3725 s
+                ' gives "01:02:05".
                 measureTimeCh1 = Right("0" + CStr(diffSecondsCh1 \ 3600), 2) + ":" + Right("0" + CStr(diffSecondsCh1 \ 60 Mod 60), 2) + ":" + Right("0" + CStr(diffSecondsCh1 Mod 60), 2)
                 lngmeasureSecCh1 = diffSecondsCh1
                 ' The limit counts whole minutes of elapsed time. A value of 5 stops the test once

@@ -511,8 +511,8 @@ Module modFrmCtrl
         chartChNrX.Series(2).Points.AddXY(diffSecondsCh1 / 60, dblResistanceDiffChNrX)
 
     End Sub
-    Sub setForcePt(ByRef chartChNrX As Chart, ByVal intChannel As Integer, ByVal dblResistanceDiffChNrX As Double)
-        If dblResistanceDiffChNrX > dblResistanceInvalid Then                 ' Dont show invalid Values
+    Sub setForcePt(ByRef chartChNrX As Chart, ByVal intChannel As Integer, ByVal dblForceChNrX As Double)
+        If dblForceChNrX > dblResistanceInvalid Then                 ' Dont show invalid Values
             Exit Sub
         End If
         diffSecondsTemp = diffSecondsCh1
@@ -520,67 +520,67 @@ Module modFrmCtrl
 
 
         ' Set Y-Axis symmetric
-        If dblResistanceDiffChNrX > dblRmaxDiff Or dblResistanceDiffChNrX < -dblRmaxDiff Then
+        If dblForceChNrX > dblRmaxDiff Or dblForceChNrX < -dblRmaxDiff Then
             ' Both sides get the same range, chosen by the larger magnitude. For example, -3.2
             ' gives ±5 with interval 0.5. Here dblIntervalNeg is stored as a negative number,
             ' unlike in setResistanceDiffPt.
-            If dblResistanceDiffChNrX > 49 Or dblResistanceDiffChNrX < -49 Then
+            If dblForceChNrX > 49 Or dblForceChNrX < -49 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 100
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -100
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 100
                 chartChNrX.ChartAreas(2).AxisY2.Minimum = -100
                 dblIntervalPos = 100
                 dblIntervalNeg = -100
-            ElseIf dblResistanceDiffChNrX > 19 Or dblResistanceDiffChNrX < -19 Then
+            ElseIf dblForceChNrX > 19 Or dblForceChNrX < -19 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 50
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -50
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 50
                 chartChNrX.ChartAreas(2).AxisY2.Minimum = -50
                 dblIntervalPos = 50
                 dblIntervalNeg = -50
-            ElseIf dblResistanceDiffChNrX > 9 Or dblResistanceDiffChNrX < -9 Then
+            ElseIf dblForceChNrX > 9 Or dblForceChNrX < -9 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 20
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -20
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 20
                 chartChNrX.ChartAreas(2).AxisY2.Minimum = -20
                 dblIntervalPos = 20
                 dblIntervalNeg = -20
-            ElseIf dblResistanceDiffChNrX > 4.9 Or dblResistanceDiffChNrX < -4.9 Then
+            ElseIf dblForceChNrX > 4.9 Or dblForceChNrX < -4.9 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 10
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -10
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 10
                 chartChNrX.ChartAreas(2).AxisY2.Minimum = -10
                 dblIntervalPos = 10
                 dblIntervalNeg = -10
-            ElseIf dblResistanceDiffChNrX > 1.9 Or dblResistanceDiffChNrX < -1.9 Then
+            ElseIf dblForceChNrX > 1.9 Or dblForceChNrX < -1.9 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 5
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -5
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 5
                 chartChNrX.ChartAreas(2).AxisY2.Minimum = -5
                 dblIntervalPos = 5
                 dblIntervalNeg = -5
-            ElseIf dblResistanceDiffChNrX > 0.95 Or dblResistanceDiffChNrX < -0.95 Then
+            ElseIf dblForceChNrX > 0.95 Or dblForceChNrX < -0.95 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 2
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -2
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 2
                 chartChNrX.ChartAreas(2).AxisY2.Minimum = -2
                 dblIntervalPos = 2
                 dblIntervalNeg = -2
-            ElseIf dblResistanceDiffChNrX > 0.45 Or dblResistanceDiffChNrX < -0.45 Then
+            ElseIf dblForceChNrX > 0.45 Or dblForceChNrX < -0.45 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 1
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -1
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 1
                 chartChNrX.ChartAreas(2).AxisY2.Minimum = -1
                 dblIntervalPos = 1
                 dblIntervalNeg = -1
-            ElseIf dblResistanceDiffChNrX > 0.15 Or dblResistanceDiffChNrX < -0.15 Then
+            ElseIf dblForceChNrX > 0.15 Or dblForceChNrX < -0.15 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 0.5
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -0.5
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 0.5
                 chartChNrX.ChartAreas(2).AxisY2.Minimum = -0.5
                 dblIntervalPos = 0.5
                 dblIntervalNeg = -0.5
-            ElseIf dblResistanceDiffChNrX > 0.09 Or dblResistanceDiffChNrX < -0.09 Then
+            ElseIf dblForceChNrX > 0.09 Or dblForceChNrX < -0.09 Then
                 chartChNrX.ChartAreas(1).AxisY.Maximum = 0.2
                 chartChNrX.ChartAreas(1).AxisY.Minimum = -0.2
                 chartChNrX.ChartAreas(2).AxisY2.Maximum = 0.2
@@ -596,11 +596,11 @@ Module modFrmCtrl
                 dblIntervalNeg = -0.1
             End If
             ' dblRmaxDiff keeps the largest absolute value seen, so the symmetric axis only grows.
-            If dblResistanceDiffChNrX > dblRmaxDiff Then
-                dblRmaxDiff = dblResistanceDiffChNrX
+            If dblForceChNrX > dblRmaxDiff Then
+                dblRmaxDiff = dblForceChNrX
             End If
-            If dblResistanceDiffChNrX < -dblRmaxDiff Then
-                dblRmaxDiff = -dblResistanceDiffChNrX
+            If dblForceChNrX < -dblRmaxDiff Then
+                dblRmaxDiff = -dblForceChNrX
             End If
             bolIntervallChange = True
         End If
@@ -641,7 +641,7 @@ Module modFrmCtrl
             End If
         End If
 
-        chartChNrX.Series(2).Points.AddXY(diffSecondsCh1 / 60, dblResistanceDiffChNrX)
+        chartChNrX.Series(2).Points.AddXY(diffSecondsCh1 / 60, dblForceChNrX)
     End Sub
 
     ''' <summary>
@@ -861,8 +861,8 @@ Module modFrmCtrl
         chkCount = 0
         Dim lngTimeSec As Long
         Dim strLogFile(intMaxSelect) As String
-        Dim strLineParts2(4) As String
-        Dim strLineParts(3) As String
+        Dim strLineFields(4) As String
+        Dim strTimeParts(3) As String
 
         rowCount = frmMaster.DataGridView1.Rows.Count
         dblAxisYResistDiffPos = 0.1
@@ -940,14 +940,14 @@ Module modFrmCtrl
                                 ' temperature, field 2 the resistance in % and field 4 the force
                                 ' difference. An empty field 4 means that time gets no difference
                                 ' point.
-                                strLineParts2 = objReader.ReadLine.Split(";")
-                                strLineParts = strLineParts2(0).Split(":")
+                                strLineFields = objReader.ReadLine.Split(";")
+                                strTimeParts = strLineFields(0).Split(":")
 
                                 ' The "hh:mm:ss" time becomes seconds. For example, "01:02:03"
                                 ' gives 3600 + 120 + 3 = 3723 s, plotted at 62.05 min. A field
                                 ' that is not numeric throws, and the file is reported as not
                                 ' openable; points already added stay on the chart.
-                                lngTimeSec = CLng(strLineParts(0) * 3600) + CLng(strLineParts(1) * 60) + CLng(strLineParts(2))
+                                lngTimeSec = CLng(strTimeParts(0) * 3600) + CLng(strTimeParts(1) * 60) + CLng(strTimeParts(2))
 
                                 ' Assigning to an Integer rounds, so 3723 / 60 + 1 = 63.05 becomes
                                 ' 63. The maximum only ever widens here.
@@ -956,36 +956,36 @@ Module modFrmCtrl
                                 End If
                                 ' The temperature maximum follows the highest reading up to 400,
                                 ' plus 1 °C.
-                                If intAxisYMax < CInt(strLineParts2(1)) + 1 And CInt(strLineParts2(1)) <= 400 Then
-                                    intAxisYMax = CInt(strLineParts2(1)) + 1 ' Y Achse muss grösser als das Temp Maximum sein
+                                If intAxisYMax < CInt(strLineFields(1)) + 1 And CInt(strLineFields(1)) <= 400 Then
+                                    intAxisYMax = CInt(strLineFields(1)) + 1 ' Y Achse muss grösser als das Temp Maximum sein
                                 End If
-                                If Not strLineParts2(4) = "" Then
-                                    If dblAxisYResistDiffNeg > CDbl(strLineParts2(4)) Then
-                                        dblAxisYResistDiffNeg = CDbl(strLineParts2(4))
+                                If Not strLineFields(4) = "" Then
+                                    If dblAxisYResistDiffNeg > CDbl(strLineFields(4)) Then
+                                        dblAxisYResistDiffNeg = CDbl(strLineFields(4))
                                     End If
                                 End If
 
-                                If Not strLineParts2(4) = "" Then
-                                    If dblAxisYResistDiffPos < CDbl(strLineParts2(4)) Then
-                                        dblAxisYResistDiffPos = CDbl(strLineParts2(4))
+                                If Not strLineFields(4) = "" Then
+                                    If dblAxisYResistDiffPos < CDbl(strLineFields(4)) Then
+                                        dblAxisYResistDiffPos = CDbl(strLineFields(4))
                                     End If
                                 End If
 
                                 ' Temperatures above 400 and resistances above 100 are not plotted
                                 ' and do not widen the axes.
-                                If CInt(strLineParts2(1)) <= 400 Then 'für unterschlagene Zahl in Logfile
-                                    frmMaster.ChartLogForce.Series(intSeriesIndex).Points.AddXY(lngTimeSec / 60, CDbl(strLineParts2(1)))
+                                If CInt(strLineFields(1)) <= 400 Then 'für unterschlagene Zahl in Logfile
+                                    frmMaster.ChartLogForce.Series(intSeriesIndex).Points.AddXY(lngTimeSec / 60, CDbl(strLineFields(1)))
                                 End If
-                                If CInt(strLineParts2(2)) <= 100 Then 'für unterschlagene Zahl in Logfile
-                                    frmMaster.ChartLogForce.Series(1).Points.AddXY(lngTimeSec / 60, CDbl(strLineParts2(2)))
-                                    If CInt(strLineParts2(2)) > intAxisY2Max Then
-                                        intAxisY2Max = CInt(strLineParts2(2))
+                                If CInt(strLineFields(2)) <= 100 Then 'für unterschlagene Zahl in Logfile
+                                    frmMaster.ChartLogForce.Series(1).Points.AddXY(lngTimeSec / 60, CDbl(strLineFields(2)))
+                                    If CInt(strLineFields(2)) > intAxisY2Max Then
+                                        intAxisY2Max = CInt(strLineFields(2))
                                     End If
                                 End If
-                                If Not strLineParts2(4) = "" Then
-                                    frmMaster.ChartLogForce.Series(2).Points.AddXY(lngTimeSec / 60, CDbl(strLineParts2(4)))
+                                If Not strLineFields(4) = "" Then
+                                    frmMaster.ChartLogForce.Series(2).Points.AddXY(lngTimeSec / 60, CDbl(strLineFields(4)))
                                     ' visueller Effect
-                                    frmMaster.ChartLogForce.Series(3).Points.AddXY(lngTimeSec / 60, CDbl(strLineParts2(4)))
+                                    frmMaster.ChartLogForce.Series(3).Points.AddXY(lngTimeSec / 60, CDbl(strLineFields(4)))
                                 End If
 
                             Loop

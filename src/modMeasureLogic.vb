@@ -23,7 +23,7 @@ Module modMeasureLogic
     Public dblProdTempCh1, dblProdTempCh2 As Double
     Public dblTmaxCh1, dblTmaxCh2, dblTmaxCh1Gel As Double
     Public dblResistance, dblResistanceTemp As Double
-    Public dblResistanceTempCount As Integer
+    Public intResistanceTempCount As Integer
     Public dblRmaxCh1 As Double
     Public dblRmaxDiff, dblRminDiff, dblRDiff As Double
     Public bolAbbrechenCh1 As Boolean = False
@@ -306,7 +306,7 @@ Module modMeasureLogic
 
             'Get force
             dblResistanceTemp = 0
-            dblResistanceTempCount = 0
+            intResistanceTempCount = 0
             ' Collects up to three accepted readings. Each gets up to five tries 50 ms apart, and
             ' only values 1..12000 are accepted.
             For i = 1 To 3 Step 1
@@ -314,7 +314,7 @@ Module modMeasureLogic
                     dblResistance = getPV1(2)
                     If dblResistance > 0 And dblResistance <= 12000 Then
                         dblResistanceTemp = dblResistanceTemp + dblResistance
-                        dblResistanceTempCount += 1
+                        intResistanceTempCount += 1
                         Exit For
                     Else
                         System.Threading.Thread.Sleep(50)
@@ -326,7 +326,7 @@ Module modMeasureLogic
 
             ' Average of the accepted readings in hundredths, so 4567 becomes 45.67, capped at 99.
             ' With no accepted reading the count is 0, giving NaN, which fails the check below.
-            dblResistance = dblResistanceTemp / dblResistanceTempCount
+            dblResistance = dblResistanceTemp / intResistanceTempCount
             dblResistance = Math.Round(dblResistance / 100, 2)
             If dblResistance >= 100 Then
                 dblResistance = 99
@@ -678,7 +678,7 @@ Module modMeasureLogic
 
             'Get force
             dblResistanceTemp = 0
-            dblResistanceTempCount = 0
+            intResistanceTempCount = 0
             ' Once gel has been detected, the load cell is no longer read and the force is
             ' reported as 0. The delay countdown then runs on elapsed time alone.
             If boolGelLimitValue = True Then
@@ -692,13 +692,13 @@ Module modMeasureLogic
                     ' failed read, retried after 50 ms, at most three tries.
                     If dblResistance >= 0 And dblResistance <= 1200 Then
                         dblResistanceTemp = dblResistanceTemp + dblResistance
-                        dblResistanceTempCount += 1
+                        intResistanceTempCount += 1
                         Exit For
                     ElseIf dblResistance > 64435 And dblResistance <= 65535 Then
                         dblResistance = 65536 - dblResistance
                         dblResistance = -dblResistance
                         dblResistanceTemp = dblResistanceTemp + dblResistance
-                        dblResistanceTempCount += 1
+                        intResistanceTempCount += 1
                         Exit For
                     Else
                         System.Threading.Thread.Sleep(50)
@@ -708,7 +708,7 @@ Module modMeasureLogic
                 ' is 0 and 0/0 gives NaN. NaN fails the <= dblResistanceInvalid test below, so the
                 ' start and in-progress blocks are skipped on that pass. The result is clamped to
                 ' ±100.
-                dblResistance = dblResistanceTemp / dblResistanceTempCount
+                dblResistance = dblResistanceTemp / intResistanceTempCount
                 dblResistance = Math.Round(dblResistance / 10, 1)
                 If dblResistance > 100 Then
                     dblResistance = 100

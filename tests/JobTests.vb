@@ -5,7 +5,6 @@
 Public Class JobTests
     Inherits ProgramTest
 
-    ' Job 1
     <Fact>
     Sub StartFillsFieldsFromIniListsLogsAndHidesEnvironment()
         WriteLog("Resin_Measure.csv", "Resin", "")
@@ -41,7 +40,6 @@ Public Class JobTests
         Assert.False(bolCh1)
     End Sub
 
-    ' Job 2
     <Fact>
     Sub CheckBoxesShowAndHideTheirFields()
         Dim form = StartProgram()
@@ -57,7 +55,6 @@ Public Class JobTests
         Assert.True(form.TxtCh1tTmax.Visible)
     End Sub
 
-    ' Job 3
     <Fact>
     Sub SetHeatingTemperatureWritesTenthsToUnit1()
         Dim form = StartProgram()
@@ -66,7 +63,6 @@ Public Class JobTests
         Assert.Equal(605, getSV(1))
     End Sub
 
-    ' Job 4
     <Fact>
     Sub TestRunsToGelPointWritesLogAndSavesSettings()
         Dim form = StartProgram()
@@ -115,7 +111,6 @@ Public Class JobTests
         Assert.Equal("stopped", form.TxtCh1StateMeasure.Text)
     End Sub
 
-    ' Job 5
     <Fact>
     Sub StopButtonClosesRunningTest()
         Dim form = StartProgram()
@@ -129,7 +124,6 @@ Public Class JobTests
         Assert.InRange(log.Length - Array.IndexOf(log, "-----;-----") - 2, 3, 1000)
     End Sub
 
-    ' Job 6
     <Fact>
     Sub HeatingAndMotorStateShownDuringTest()
         Dim form = StartProgram()
@@ -141,7 +135,6 @@ Public Class JobTests
         Assert.Equal("Ready", form.TxtCh1StateHeat.Text)
     End Sub
 
-    ' Job 7
     <Fact>
     Sub LogListShowsHeaderValuesSortedByPathDescending()
         WriteLog("A_Measure.csv", "Resin A", "")
@@ -153,7 +146,6 @@ Public Class JobTests
         Assert.Equal(pathB, row(0).Cells(15).Value)
     End Sub
 
-    ' Job 8
     <Fact>
     Sub ShowCheckedLogOrRefuseMoreThanOne()
         Dim form = StartOnLogTab()
@@ -163,7 +155,6 @@ Public Class JobTests
         Assert.Equal({"Es können max. 1 selektiert werden"}, Answer(DialogResult.OK, Sub() form.BtnLogSelected.PerformClick()))
     End Sub
 
-    ' Job 9
     <Fact>
     Sub DeselectAllUnchecksEveryRow()
         Dim form = StartOnLogTab()
@@ -173,7 +164,6 @@ Public Class JobTests
         Assert.All(form.DataGridView1.Rows.Cast(Of DataGridViewRow), Sub(r) Assert.Equal(False, r.Cells(0).Value))
     End Sub
 
-    ' Job 10
     <Fact>
     Sub DeleteRemovesCheckedLogsOnlyAfterConfirmation()
         Dim form = StartOnLogTab()
@@ -187,7 +177,6 @@ Public Class JobTests
         Assert.Equal(1, form.DataGridView1.Rows.Count)
     End Sub
 
-    ' Job 11
     <Fact>
     Sub PlotDrawsOneCheckedLogAndRefusesTwo()
         Dim form = StartOnLogTab("00:00:00;21.5;0;23;0.5" & vbCrLf & "01:02:03;121.4;0;23;-3.2")
